@@ -144,8 +144,6 @@ REPEAT1:
 
 		'日付：2005/04/30
 
-		On Error Resume Next
-
 		With MainForm.Instance
 			Array.ForEach(Of Form)(.MdiChildren, Sub(aobj)
 													 If aobj.Name <> strMe Then

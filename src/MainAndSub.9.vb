@@ -265,7 +265,7 @@ Partial Module MainAndSub
             For j = 1 To iCls '組
                 strCls = ""
                 ' istrC acts as a bit set: 1 adds gstrNumNM, 2 adds gstrNumGN and 4 adds
-                ' gstrNumAB. For example, 5 gives the NM form followed by the AB form, and 0 gives
+                ' gstrNumABC. For example, 5 gives the NM form followed by the AB form, and 0 gives
                 ' no class part.
                 If istrC = 1 Or istrC = 3 Or istrC = 5 Or istrC = 7 Then
                     strCls = strCls & gstrNumNM(j)
@@ -274,7 +274,7 @@ Partial Module MainAndSub
                     strCls = strCls & gstrNumGN(j)
                 End If
                 If istrC = 4 Or istrC = 5 Or istrC = 6 Or istrC = 7 Then
-                    strCls = strCls & gstrNumAB(j)
+                    strCls = strCls & gstrNumABC(j)
                 End If
                 gintClass = gintClass + 1
 
@@ -398,7 +398,7 @@ Partial Module MainAndSub
                     strCls = strCls & gstrNumGN(j)
                 End If
                 If istrC = 4 Or istrC = 5 Or istrC = 6 Or istrC = 7 Then
-                    strCls = strCls & gstrNumAB(j)
+                    strCls = strCls & gstrNumABC(j)
                 End If
                 gintClass = gintClass + 1
 
@@ -483,7 +483,7 @@ Partial Module MainAndSub
                     strCls = strCls & gstrNumGN(j)
                 End If
                 If istrC = 4 Or istrC = 5 Or istrC = 6 Or istrC = 7 Then
-                    strCls = strCls & gstrNumAB(j)
+                    strCls = strCls & gstrNumABC(j)
                 End If
                 gintClass = gintClass + 1
 
