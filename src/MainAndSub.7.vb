@@ -212,18 +212,19 @@ Partial Module MainAndSub
             index = tas.IndexOf(Sentaku(counter))
             ' The RemoveCRLT result selects the action. -2 skips the entry, -1 reinitialises it, 0
             ' removes it, and any value above 0 only records it for undo.
-            rgnswt = tas(counter).RemoveCRLT(CRLT)
+            rgnswt = Sentaku(counter).RemoveCRLT(CRLT)
 
             If rgnswt = -2 Then Continue For
             If rgnswt = -1 Then
                 Sentaku(counter).Initialize()
             ElseIf rgnswt = 0 Then
                 ItteModosi.sItteS(counter)
-                tas.Remove(Sentaku(counter))
+                tas.RemoveAt(index)
                 gintSJyugyo -= 1
             ElseIf rgnswt > 0 Then
                 ItteModosi.sItteS(counter)
             End If
+            If rgnswt <> 0 Then tas(index) = Sentaku(counter)
         Next
         ' The array is rebuilt only after the loop, so Sentaku indexes do not shift while it runs.
         Sentaku = tas.ToArray
