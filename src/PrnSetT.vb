@@ -3,7 +3,7 @@ Option Explicit On
 
 ''' <summary>The print setting of the teachers' timetables: the teachers to print.</summary>
 Public Class PrnSetT
-    Inherits Form
+    Inherits frmMdiChild
     Friend lstTeach As New CheckedListBox
 
     Public Shared ReadOnly Property Instance() As PrnSetT
@@ -17,7 +17,6 @@ Public Class PrnSetT
         Text = "印刷設定（先生）"
         lstTeach.Dock = DockStyle.Fill
         Controls.Add(lstTeach)
-        MdiParent = MainForm.Instance
     End Sub
 
     Private Sub PrnSetT_Load(sender As Object, e As EventArgs) Handles Me.Load

@@ -3,7 +3,7 @@ Option Explicit On
 
 ''' <summary>The check log that sJSoutALL writes to.</summary>
 Public Class fmLOG
-    Inherits Form
+    Inherits frmMdiChild
     Friend Text1 As New TextBox
 
     Public Shared ReadOnly Property Instance() As fmLOG
@@ -21,6 +21,5 @@ Public Class fmLOG
         Text1.Dock = DockStyle.Fill
         Controls.Add(Text1)
         ClientSize = New Size(600, 240)
-        MdiParent = MainForm.Instance
     End Sub
 End Class

@@ -3,7 +3,7 @@ Option Explicit On
 
 ''' <summary>The report of the placement: periods in all, placed and unplaced, and the unplaced lessons.</summary>
 Public Class frmAutoReport
-    Inherits Form
+    Inherits frmMdiChild
     Friend Text1 As New TextBox
 
     Public Sub New()
@@ -15,7 +15,6 @@ Public Class frmAutoReport
         Text1.Dock = DockStyle.Fill
         Controls.Add(Text1)
         ClientSize = New Size(480, 320)
-        MdiParent = MainForm.Instance
     End Sub
 
     Public Sub frmAutoReport_Paint(ByVal form As frmAutoReport)

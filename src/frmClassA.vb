@@ -3,7 +3,7 @@ Option Explicit On
 
 ''' <summary>The list of classes: one box per class, and a button that moves to the last class.</summary>
 Public Class frmClassA
-    Inherits Form
+    Inherits frmMdiChild
     ''' <summary>Picture1(i) shows class i.</summary>
     Friend Picture1 As New List(Of Label)
     Friend WithEvents _Command3_1 As New Button
@@ -22,7 +22,6 @@ Public Class frmClassA
         _Command3_1.SetBounds(4, 4, 80, 24)
         Controls.Add(_Command3_1)
         ClientSize = New Size(600, 400)
-        MdiParent = MainForm.Instance
         frmClassA_Paint(Me)
     End Sub
 

@@ -3,7 +3,7 @@ Option Explicit On
 
 ''' <summary>An MDI child that shows day/hour cells of a table as a grid: one row per record.</summary>
 Public Class frmGridBase
-    Inherits Form
+    Inherits frmMdiChild
     Friend Grid As New DataGridView
     ''' <summary>The record numbers in the order of the rows; Nothing = 1, 2, 3, ...</summary>
     Friend Order As List(Of Integer)
@@ -15,7 +15,6 @@ Public Class frmGridBase
         Grid.RowHeadersWidth = 120
         Controls.Add(Grid)
         ClientSize = New Size(800, 400)
-        MdiParent = MainForm.Instance
     End Sub
 
     ''' <summary>Fills the grid from names(1..count) and their cells; a teacher row names the classes.</summary>

@@ -3,7 +3,7 @@ Option Explicit On
 
 ''' <summary>The start window shown when no file is given: open a file or the last one.</summary>
 Public Class frmKidou
-    Inherits Form
+    Inherits frmMdiChild
     Friend WithEvents cmdOpen As New Button
     Friend WithEvents cmdLast As New Button
 
@@ -15,7 +15,6 @@ Public Class frmKidou
         cmdLast.SetBounds(20, 60, 280, 30)
         cmdLast.Text = "前回のファイルを開く"
         Controls.AddRange(New Control() {cmdOpen, cmdLast})
-        MdiParent = MainForm.Instance
     End Sub
 
     Private Sub frmKidou_Load(sender As Object, e As EventArgs) Handles Me.Load
