@@ -343,6 +343,7 @@ Partial Module MainAndSub
 
         Catch ex As Exception
         End Try
+        Application.Run(MainForm)
 
     End Sub
 

@@ -79,6 +79,7 @@ Public Class MainForm
         If LCase(Strings.Right(strPath, 3)) = "ide" OrElse LCase(Strings.Right(strPath, 4)) = "idex" Then
             If funGetIdeFile(strPath) <> 0 Then Exit Sub
             subPutRecentFiles(strPath)
+            RegSort(0)
         ElseIf subGetiddFILE(strPath, "HCLTSJ") = 0 Then
             Mid(gstrDataFileName, Len(gstrDataFileName), 1) = "e"
         Else
@@ -111,6 +112,7 @@ Public Class MainForm
         Text = "サンプル時間割 2022 Pro 体験版　" & gstrDataFileName
         gintUpdateFlg = 0
         subPutRecentFiles(strPath)
+        RegSort(0)
     End Sub
 
     Private Sub menuEnd_Click(sender As Object, e As EventArgs) Handles menuEnd.Click

@@ -7,7 +7,7 @@ Module basJyugyo
     Private Sub AddEntry(ByRef cells() As tblIN2020, ByVal no As Integer, ByVal D As Integer, ByVal H As Integer, ByVal entry As tblNKJH)
         If no <= 0 OrElse cells Is Nothing OrElse no > cells.Length - 1 Then Exit Sub
         With cells(no).DDHH(D)(H)
-            If .IntNumZero >= 10 Then Exit Sub
+            If .IntNumZero >= 10 OrElse Array.IndexOf(.IntNKJH_AR, entry, 1, .IntNumZero) > 0 Then Exit Sub
             .IntNumZero += 1
             .IntNKJH_AR(.IntNumZero) = entry
         End With

@@ -53,5 +53,6 @@ Public Class frmSentakuBase
         For s As Integer = 1 To gintSJyugyo
             lstSentaku.Items.Add(Trim(Sentaku(s).strName))
         Next
+        ArrangeControls()
     End Sub
 End Class

@@ -63,6 +63,8 @@ Public Class ChildWindowTests
         Dim f As frmSenCheck = frmSenCheck.Instance
         f.Show()
         Assert.AreEqual({"選択Ａ"}, f.lstSentaku.Items.Cast(Of String).ToArray)
+        Assert.AreEqual(f.ClientSize.Height * (100 - f.LowPer) \ 100, f.Frame4.Bottom, 4.0)
+        Assert.Greater(f.cmdOK.Top, f.Frame4.Bottom)
         Assert.AreSame(f, frmSenCheck.Instance)
         f.Close()
         Assert.AreNotSame(f, frmSenCheck.Instance)

@@ -83,6 +83,11 @@ Public Class MainWindowTests
         Assert.AreEqual({"A.ide"}, RecentMenu())
         subGetReg(0)
         Assert.AreEqual("", gstrLastFile, "the last file was cut from the list")
+        Dim path As String = IO.Path.GetTempFileName & ".ide"
+        funPutIdeFile(path)
+        MainForm.Instance.OpenDataFile(path)
+        Assert.AreEqual({path, "A.ide"}, RecentMenu(), "opening a file rebuilds the menu")
+        Assert.AreSame(MainForm.Instance.menuEnd, MainForm.Instance.menuFile.DropDownItems(13))
     End Sub
 
     <Test>

@@ -4,8 +4,8 @@ Option Explicit On
 Imports System.Reflection
 
 ''' <summary>
-''' Answers the message boxes that open while it lives with the button of the given result, and
-''' keeps their texts in Texts.
+''' Answers the message boxes that open while it lives with the button of the given result (under
+''' Mono the button whose text names it), and keeps their texts in Texts.
 ''' </summary>
 Class MsgAnswer
     Implements IDisposable
@@ -27,7 +27,7 @@ Class MsgAnswer
                 If fi.FieldType Is GetType(String) Then s &= CStr(fi.GetValue(f)) & vbLf
             Next
             Texts.Add(s)
-            Dim b As Button = f.Controls.OfType(Of Button).FirstOrDefault(Function(x) x.DialogResult = answer)
+            Dim b As Button = f.Controls.OfType(Of Button).FirstOrDefault(Function(x) x.DialogResult = answer OrElse x.Text = answer.ToString)
             If b IsNot Nothing Then b.PerformClick() Else f.Close()
         Next
     End Sub

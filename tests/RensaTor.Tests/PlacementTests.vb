@@ -14,7 +14,7 @@ Public Class PlacementTests
         Dim jj As Integer = AddLesson(1, 1, 1, 1, 1, 0, 0, 2, 2, 0, 0)
         JUGYO(jj).intNKJH(3).intHOPT = 20
         JUGYO(jj).intNKJH(4).intHOPT = 25
-        Dim ss As Integer = AddJoint("選択", 1, 1, 2, 2, 2, 2, 3)
+        Dim ss As Integer = AddJoint("選択", 1, 1, 2, 2, 2, 2, 3, 2, 3, 3)
         Sentaku(ss).intDnum(1) = 3
         Sentaku(ss).intHnum(1) = 3
         sJSSETALL(True)
@@ -22,7 +22,7 @@ Public Class PlacementTests
         Assert.AreEqual("1J", CellNums(InTeach2020(1).DDHH(2)(2)))
         Assert.AreEqual(20, InLesson2020(1).DDHH(2)(2).IntNKJH_AR(1).intHOPT)
         Assert.AreEqual("1S", CellNums(InClass2020(2).DDHH(3)(3)))
-        Assert.AreEqual("1S", CellNums(InTeach2020(3).DDHH(3)(3)))
+        Assert.AreEqual("1S", CellNums(InTeach2020(3).DDHH(3)(3)), "rows sharing a class and a teacher give one entry")
         Assert.AreEqual(15, JUGYO(jj).intNKJH(4).intHOPT, "a fixed mark with no day is lowered")
         Assert.AreEqual(5, gintKOMA)
         Assert.AreEqual(2, gintNOKORI)
