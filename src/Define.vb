@@ -210,9 +210,10 @@ Module Define
         Return c
     End Function
 
+    ''' <summary>Initialises the records that have no pattern yet; records in use keep theirs.</summary>
     Public Sub InitTbClass(ByRef tbl() As tblMASTER)
         For i As Integer = 0 To tbl.Length - 1
-            tbl(i).Initialize()
+            If tbl(i).iOPT.iNM Is Nothing Then tbl(i).Initialize()
         Next
     End Sub
 

@@ -139,8 +139,8 @@ Partial Module MainAndSub
             ' This selects the last distinct value added. cnti = 1 means only one value was found,
             ' which picks the tooltip text below.
             comb1.SelectedIndex = cnti
-            If wEnabled = True Then comb1.Enabled = wEnabled
         End If
+        If wEnabled = True Then comb1.Enabled = wEnabled
     End Sub
     Public Sub sComb1LSNSet(ByRef comb1 As System.Windows.Forms.ComboBox, ByVal strA As String)
         Dim frmf As Form
@@ -182,8 +182,8 @@ Partial Module MainAndSub
                 End If
             Next CtlX
             comb1.SelectedIndex = cnti
-            If wEnabled = True Then comb1.Enabled = wEnabled
         End If
+        If wEnabled = True Then comb1.Enabled = wEnabled
     End Sub
 
     Public Sub SCombSetTCR(ByRef comb2 As System.Windows.Forms.ComboBox, ByVal type As Integer, ByVal indexofitem As Integer)
@@ -460,8 +460,8 @@ Partial Module MainAndSub
                 End If
             Next CtlX
             comb3.SelectedIndex = cnti
-            If wEnabled = True Then comb3.Enabled = wEnabled
         End If
+        If wEnabled = True Then comb3.Enabled = wEnabled
     End Sub
     Public Function PadAndWidenText(ByVal strAA As String, ByVal iNN As Integer) As String
         Dim strBB As String

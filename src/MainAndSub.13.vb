@@ -70,7 +70,7 @@ Partial Module MainAndSub
             End If
             ' From the first matching period on, each slot takes the values from count places
             ' later. Example: count 2 makes slot 3 take slot 5's day, hour and option, with slot
-            ' 5's intJnum minus 2.
+            ' 5's intJnum minus 1, since one group has left (minus 0 when none matched).
             If (Jn <= JUGYO(JJ).intNKJH(j).intJnum) Then
                 ' Periods are held in slots 1 to 32. A slot whose source would be past 32 is
                 ' zeroed.
@@ -78,7 +78,7 @@ Partial Module MainAndSub
                     JUGYO(JJ).intDnum(j) = JUGYO(JJ).intDnum(j + count)
                     JUGYO(JJ).intHnum(j) = JUGYO(JJ).intHnum(j + count)
                     JUGYO(JJ).intNKJH(j).intHOPT = JUGYO(JJ).intNKJH(j + count).intHOPT
-                    JUGYO(JJ).intNKJH(j).intJnum = JUGYO(JJ).intNKJH(j + count).intJnum - count
+                    JUGYO(JJ).intNKJH(j).intJnum = JUGYO(JJ).intNKJH(j + count).intJnum - Math.Min(count, 1)
                 Else
                     JUGYO(JJ).intDnum(j) = 0
                     JUGYO(JJ).intHnum(j) = 0

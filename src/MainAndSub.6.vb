@@ -202,7 +202,7 @@ Partial Module MainAndSub
                         .CmnDialogSave.OverwritePrompt = True
                         ' An output image goes through the save dialog, and a name typed without
                         ' an extension gets .bmp added.
-                        If .CmnDialogSave.ShowDialog(MainForm.Instance) = DialogResult.Cancel Then fstrGetPathName = "" Else fstrGetPathName = .CmnDialogSave.FileName
+                        If .CmnDialogSave.ShowDialog(MainForm.Instance) = DialogResult.Cancel Then fstrGetPathName = "" Else .CmnDialogOpen.FileName = .CmnDialogSave.FileName : fstrGetPathName = .CmnDialogOpen.FileName
 
                     Case 13
                         .CmnDialogOpen.Title = "結合する時間割データファイル名を指定（入力）"
@@ -217,11 +217,7 @@ Partial Module MainAndSub
                         .CmnDialogOpen.CheckFileExists = True
                         .CmnDialogOpen.CheckPathExists = True
                         .CmnDialogOpen.ShowReadOnly = False
-                        ' The dialog result is not read here; the returned value is whatever
-                        ' FileName holds after the dialog closes.
-                        .CmnDialogOpen.ShowDialog()
-                        .CmnDialogSave.FileName = .CmnDialogOpen.FileName
-                        fstrGetPathName = .CmnDialogOpen.FileName
+                        If .CmnDialogOpen.ShowDialog() = DialogResult.Cancel Then fstrGetPathName = "" Else .CmnDialogSave.FileName = .CmnDialogOpen.FileName : fstrGetPathName = .CmnDialogOpen.FileName
                     Case 14
                         .CmnDialogOpen.Title = "連結する時間割データファイル名を指定（入力）"
                         .CmnDialogSave.Title = "連結する時間割データファイル名を指定（入力）"
@@ -234,9 +230,7 @@ Partial Module MainAndSub
                         .CmnDialogOpen.CheckFileExists = True
                         .CmnDialogOpen.CheckPathExists = True
                         .CmnDialogOpen.ShowReadOnly = False
-                        .CmnDialogOpen.ShowDialog()
-                        .CmnDialogSave.FileName = .CmnDialogOpen.FileName
-                        fstrGetPathName = .CmnDialogOpen.FileName
+                        If .CmnDialogOpen.ShowDialog() = DialogResult.Cancel Then fstrGetPathName = "" Else .CmnDialogSave.FileName = .CmnDialogOpen.FileName : fstrGetPathName = .CmnDialogOpen.FileName
 
                     Case -2
 
@@ -373,8 +367,7 @@ Partial Module MainAndSub
                         .CmnDialogOpen.CheckPathExists = True
                         .CmnDialogSave.OverwritePrompt = True
 
-                        .CmnDialogSave.ShowDialog()
-                        fstrGetPathName = .CmnDialogSave.FileName
+                        If .CmnDialogSave.ShowDialog() = DialogResult.Cancel Then fstrGetPathName = "" Else .CmnDialogOpen.FileName = .CmnDialogSave.FileName : fstrGetPathName = .CmnDialogOpen.FileName
                     Case -16
 
                         .CmnDialogOpen.Title = "出力先のHTMLファイル名を指定"

@@ -274,9 +274,9 @@ Partial Module MainAndSub
         ReDim TranTBL(gintClass + 1)
 
         For i = 1 To gintClass
-            ' The table grows only for numbers above gintClass + 1, because gintClass + 1 itself
-            ' already fits.
-            If Class_Renamed(i).intNum > gintClass + 1 Then ReDim Preserve TranTBL(Class_Renamed(i).intNum + 1)
+            ' The table grows only for numbers past its end, so the slot of an earlier, larger
+            ' number is kept.
+            If Class_Renamed(i).intNum > UBound(TranTBL) Then ReDim Preserve TranTBL(Class_Renamed(i).intNum + 1)
             TranTBL(Class_Renamed(i).intNum) = i
             Class_Renamed(i).intNum = i
         Next
@@ -300,9 +300,9 @@ Partial Module MainAndSub
         '教師再定義
         If gintTeach > 0 Then
             For i = 1 To gintTeach
-                ' A teacher room above the class count is recorded for undo and set to 0, so it
+                ' A teacher room past the table's end is recorded for undo and set to 0, so it
                 ' maps to 0.
-                If Teach(i).intRoom > gintClass Then
+                If Teach(i).intRoom > UBound(TranTBL) Then
                     ItteModosi.sItteT(i)
                     Teach(i).intRoom = 0
                 End If
@@ -347,7 +347,7 @@ Partial Module MainAndSub
         ReDim TranTBL(gintRoom + 1)
 
         For i = 1 To gintRoom
-            If Room(i).intNum > gintRoom + 1 Then ReDim Preserve TranTBL(Room(i).intNum + 1)
+            If Room(i).intNum > UBound(TranTBL) Then ReDim Preserve TranTBL(Room(i).intNum + 1)
             TranTBL(Room(i).intNum) = i
             Room(i).intNum = i
         Next
@@ -413,7 +413,7 @@ Partial Module MainAndSub
         ReDim TranTBL(gintTeach + 1)
 
         For i = 1 To gintTeach
-            If Teach(i).intNum > gintTeach + 1 Then ReDim Preserve TranTBL(Teach(i).intNum + 1)
+            If Teach(i).intNum > UBound(TranTBL) Then ReDim Preserve TranTBL(Teach(i).intNum + 1)
             TranTBL(Teach(i).intNum) = i
             Teach(i).intNum = i
         Next

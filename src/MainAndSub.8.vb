@@ -56,10 +56,10 @@ Partial Module MainAndSub
                             ' Only non-joint entries (intHOPT below 29) are remapped here. Joint
                             ' entries keep their number and are remapped by ReNumSJyugyo.
                             If InClass2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intHOPT < 29 Then  '合併以外
-                                ' A number above the lesson count has nothing to map to and is set
+                                ' A number past the table's end has nothing to map to and is set
                                 ' to 0. The filter below drops it, and it drops numbers the table
                                 ' maps to 0 in the same way.
-                                If InClass2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum > gintJyugyo Then
+                                If InClass2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum > TranCrr Then
                                     InClass2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum = 0
                                 Else
                                     InClass2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum = TranTBL(InClass2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum)
@@ -93,7 +93,7 @@ Partial Module MainAndSub
                         Pr2 = InRoom2020(j).DDHH(Pr)(k).IntNumZero
                         For i = 1 To Pr2
                             If InRoom2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intHOPT < 29 Then  '合併以外
-                                If InRoom2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum > gintJyugyo Then
+                                If InRoom2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum > TranCrr Then
                                     InRoom2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum = 0
                                 Else
                                     InRoom2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum = TranTBL(InRoom2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum)
@@ -122,7 +122,7 @@ Partial Module MainAndSub
                         For i = 1 To Pr2
 
                             If InLesson2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intHOPT < 29 Then  '合併以外
-                                If InLesson2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum > gintJyugyo Then
+                                If InLesson2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum > TranCrr Then
                                     InLesson2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum = 0
                                 Else
                                     InLesson2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum = TranTBL(InLesson2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum)
@@ -151,7 +151,7 @@ Partial Module MainAndSub
                         Pr2 = InTeach2020(j).DDHH(Pr)(k).IntNumZero
                         For i = 1 To Pr2
                             If InTeach2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intHOPT < 29 Then  '合併以外
-                                If InTeach2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum > gintJyugyo Then
+                                If InTeach2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum > TranCrr Then
                                     InTeach2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum = 0
                                 Else
                                     InTeach2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum = TranTBL(InTeach2020(j).DDHH(Pr)(k).IntNKJH_AR(i).intNum)
@@ -205,7 +205,7 @@ Partial Module MainAndSub
 
         For j = 1 To BintSjyugyo
 
-            If Sentaku(j).intNum > gintSJyugyo + 1 Then
+            If Sentaku(j).intNum > UBound(TranTBL) Then
                 ReDim Preserve TranTBL(Sentaku(j).intNum + NO1)
             End If
             TranTBL(Sentaku(j).intNum) = j
@@ -362,7 +362,7 @@ Partial Module MainAndSub
         ReDim TranTBL(gintLesson + NO1)
 
         For j = 1 To gintLesson
-            If Lesson(j).intNum > gintLesson + 1 Then
+            If Lesson(j).intNum > UBound(TranTBL) Then
                 ReDim Preserve TranTBL(Lesson(j).intNum + NO1)
             End If
             TranTBL(Lesson(j).intNum) = j

@@ -74,7 +74,7 @@ Partial Module MainAndSub
                     End If
                     ' Once 32 groups are in use, n stops at 32, so every later new group
                     ' overwrites slot 32 and takes colour 32.
-                    gstrColor(n) = Lesson(i).strZoku2
+                    gstrColor(n) = VB.Trim(Lesson(i).strZoku2)
                     Lesson(i).lngColor = glngColorTBL(n)
                 End If
             End If
@@ -127,7 +127,7 @@ Partial Module MainAndSub
                     If n < 32 Then
                         n = n + 1
                     End If
-                    gstrColor(n) = Teach(i).strZoku2
+                    gstrColor(n) = VB.Trim(Teach(i).strZoku2)
                     Teach(i).lngColor = glngColorTBL(n)
                 End If
             End If
@@ -359,8 +359,10 @@ Partial Module MainAndSub
 
         On Error Resume Next
 
-        ReDim InClass2020(1)
-        InitTbINand2(InClass2020)
+        If gintClass = 0 Then
+            ReDim InClass2020(1)
+            InitTbINand2(InClass2020)
+        End If
 
         If replaceRoom AndAlso gintRoom = 0 Then
             ReDim Room(1)

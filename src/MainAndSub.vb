@@ -265,9 +265,6 @@ Partial Module MainAndSub
                             gstrDESTPATH = ""
                             gintModeFLG = 0
                             subMenuSET()
-                            ' Leaving here skips subGetReg, the edition menu settings and showing
-                            ' MainForm below.
-                            Exit Sub
                         End If
                     Else
                         If subGetiddFILE(gstrDESTPATH, "HCLTSJ") = 0 Then

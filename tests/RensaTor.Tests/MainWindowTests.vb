@@ -119,6 +119,12 @@ Public Class MainWindowTests
         MainForm.Instance.CmnDialogOpen.FileName = "/tmp/data/plan.ide"
         Assert.AreEqual("", fstrGetPathName(99, "plan.ide"))
         Assert.AreEqual({"/tmp/data/", "plan.ide"}, {Define.gstrGetPath, Define.gstrGetFile})
+        Using m As New MsgAnswer(DialogResult.Cancel)
+            For Each sel As Integer In {13, 14, -12}
+                Assert.AreEqual("", fstrGetPathName(sel, "/tmp/data/plan.ide"), "a cancel in dialog " & sel & " gives no name")
+            Next
+            Assert.AreEqual(3, m.Texts.Count)
+        End Using
         Printing.GBolTextFile = False
         Dim p As String = "", f As String = ""
         SeparatePathAndFile("C:\data\plan.dat", p, f)

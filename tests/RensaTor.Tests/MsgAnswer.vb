@@ -4,8 +4,8 @@ Option Explicit On
 Imports System.Reflection
 
 ''' <summary>
-''' Answers the message boxes that open while it lives with the button of the given result (under
-''' Mono the button whose text names it), and keeps their texts in Texts.
+''' Answers the message boxes and file dialogs that open while it lives with the button of the
+''' given result (under Mono the button whose text names it), and keeps their texts in Texts.
 ''' </summary>
 Class MsgAnswer
     Implements IDisposable
@@ -21,7 +21,7 @@ Class MsgAnswer
 
     Private Sub tm_Tick(sender As Object, e As EventArgs) Handles tm.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-            If Not f.GetType.FullName.Contains("MessageBox") Then Continue For
+            If Not f.GetType.FullName.Contains("MessageBox") AndAlso Not f.GetType.FullName.Contains("DialogForm") Then Continue For
             Dim s As String = ""
             For Each fi As FieldInfo In f.GetType.GetFields(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
                 If fi.FieldType Is GetType(String) Then s &= CStr(fi.GetValue(f)) & vbLf

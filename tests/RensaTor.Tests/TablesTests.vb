@@ -34,6 +34,7 @@ Public Class TablesTests
         Assert.AreEqual(1, Class_Renamed(6).iOPT.iNM(5, 6), "each class copies the basic pattern")
         subMakeClassRoom(1, 1, "-", 2, 3, False)
         Assert.AreEqual("一-１一", Class_Renamed(7).strName)
+        Assert.AreEqual(1, Class_Renamed(6).iOPT.iNM(5, 6), "the classes already there keep their pattern")
     End Sub
 
     <Test>
@@ -47,6 +48,12 @@ Public Class TablesTests
         Assert.AreEqual("中１年", Class_Renamed(1).strZoku1)
         Assert.AreEqual("３年Ａ", Room(6).strName)
         Assert.AreEqual("高３年", Room(6).strZoku1)
+        AddLesson(1, 1, 1, 1, 1)
+        sJSSETALL(True)
+        subMakeClassRoomTK(0, 1, "年", 1, 4, False)
+        Assert.AreEqual(12, gintClass)
+        Assert.AreEqual("1J", CellNums(InClass2020(1).DDHH(1)(1)), "the classes already there keep their cells")
+        Assert.AreEqual(1, Class_Renamed(6).iOPT.iNM(5, 6))
     End Sub
 
     <Test>
@@ -73,6 +80,18 @@ Public Class TablesTests
     End Sub
 
     <Test>
+    Public Sub CombSets_WithNoRecords_LeaveAnEnabledComboEnabled()
+        gintTeach = 0
+        gintLesson = 0
+        Dim c As New ComboBox
+        sComb1Set(c, "")
+        sComb1LSNSet(c, "")
+        sComb3Set(c, "")
+        Assert.IsTrue(c.Enabled)
+        Assert.AreEqual(1, c.Items.Count)
+    End Sub
+
+    <Test>
     Public Sub ReNumClass_MapsOldNumbersInLessonsJointLessonsAndTeachers()
         Class_Renamed(1).intNum = 2
         Class_Renamed(2).intNum = 1
@@ -87,6 +106,11 @@ Public Class TablesTests
         Assert.AreEqual(1, Teach(1).intRoom)
         Assert.AreEqual(0, Teach(2).intRoom, "a room past the classes maps to 0")
         Assert.AreEqual("1J", CellNums(InClass2020(2).DDHH(1)(1)))
+        Class_Renamed(1).intNum = 10
+        Class_Renamed(2).intNum = 8
+        JUGYO(1).CRLT(0).intC = 10
+        ReNumClass()
+        Assert.AreEqual(1, JUGYO(1).CRLT(0).intC, "a later, smaller old number keeps the earlier mapping")
     End Sub
 
     <Test>
@@ -99,6 +123,11 @@ Public Class TablesTests
         Assert.AreEqual(3, JUGYO(1).CRLT(0).intR)
         Assert.AreEqual(3, Class_Renamed(1).intRoom)
         Assert.AreEqual(1, Lesson(2).intRoom)
+        Room(1).intNum = 10
+        Room(2).intNum = 8
+        Lesson(2).intRoom = 10
+        ReNumRoom()
+        Assert.AreEqual(1, Lesson(2).intRoom, "a later, smaller old number keeps the earlier mapping")
     End Sub
 
     <Test>
@@ -111,6 +140,11 @@ Public Class TablesTests
         Assert.AreEqual(3, JUGYO(1).CRLT(0).intT)
         Assert.AreEqual(1, Sentaku(1).CRLT(1).intT)
         Assert.AreEqual("1J", CellNums(InTeach2020(3).DDHH(1)(1)))
+        Teach(1).intNum = 9
+        Teach(2).intNum = 7
+        Sentaku(1).CRLT(1).intT = 9
+        ReNumTeach()
+        Assert.AreEqual(1, Sentaku(1).CRLT(1).intT, "a later, smaller old number keeps the earlier mapping")
     End Sub
 
     <Test>
@@ -125,6 +159,11 @@ Public Class TablesTests
         Assert.AreEqual(2, JUGYO(1).CRLT(0).intL)
         Assert.AreEqual(-2, gintOPTKam(1, 1))
         Assert.AreEqual(1, gintOPTKam(2, 1))
+        Lesson(1).intNum = 9
+        Lesson(3).intNum = 7
+        JUGYO(1).CRLT(0).intL = 9
+        ReNumLesson()
+        Assert.AreEqual(1, JUGYO(1).CRLT(0).intL, "a later, smaller old number keeps the earlier mapping")
     End Sub
 
     <Test>
@@ -194,6 +233,7 @@ Public Class TablesTests
         Assert.AreEqual({2, 2}, {JUGYO(2).intDnum(1), JUGYO(2).intHnum(2)})
         Assert.AreEqual(2, JUGYO(1).numMAX)
         Assert.AreEqual(3, JUGYO(1).intDnum(2))
+        Assert.AreEqual(2, JUGYO(1).intNKJH(2).intJnum, "the later group's number drops by one")
         Dim one As Integer = AddLesson(2, 1, 1, 1, 1)
         Dim all As Integer = 1
         Assert.AreEqual(1, fJSplit(one, all), "splitting off every period is refused")

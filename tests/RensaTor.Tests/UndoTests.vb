@@ -15,8 +15,10 @@ Public Class UndoTests
         ItteModosi.gintItteFLG = 1
         popupDEF1.popCINDEX = 2
         popupDEF1.gcurPoint = 6
+        Teach(1).intRoom = 6
         frmClassA.Instance.Show()
         DELClass()
+        Assert.AreEqual(5, Teach(1).intRoom, "the homeroom follows the last class to its new number")
         Assert.AreEqual(5, gintClass)
         Assert.AreEqual("２年Ａ", Class_Renamed(2).strName)
         Assert.AreEqual(2, ItteModosi.ItteC(0).intIndex)
