@@ -151,11 +151,11 @@ Partial Module MainAndSub
 
         For Each WForm In MainForm.MdiChildren
             If WForm.Name = "frmTeachJA" Then
-                frmTeachJA.frmTeachJA_Paint(WForm) 'RUN SUB ✔️
+                frmTeachJA.frmTeachJA_Paint(WForm)
             ElseIf WForm.Name = "frmTeachJS" Then
                 ' This call is late-bound on the child form itself and relies on Option Strict
                 ' Off.
-                WForm.frmTeachJS_Paint(WForm) 'RUN SUB ✔️
+                WForm.frmTeachJS_Paint(WForm)
             End If
         Next WForm
 
@@ -167,9 +167,9 @@ Partial Module MainAndSub
 
         For Each WForm In MainForm.MdiChildren
             If WForm.Name = "frmClassJA" Then
-                frmClassJA.frmClassJA_Paint(WForm) 'RUN SUB ✔️
+                frmClassJA.frmClassJA_Paint(WForm)
             ElseIf WForm.Name = "frmClassJS" Then
-                WForm.frmClassJS_Paint(WForm) 'RUN SUB ✔️
+                WForm.frmClassJS_Paint(WForm)
             End If
         Next WForm
 
