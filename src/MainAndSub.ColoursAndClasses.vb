@@ -224,7 +224,6 @@ Partial Module MainAndSub
         Dim j As Integer
         Dim strName As String
         Dim strCls As String
-        Dim strWK As String
 
         ' Any error inside this routine is skipped silently, so a failed step can leave a class or
         ' room only partly filled.
@@ -355,7 +354,6 @@ Partial Module MainAndSub
         Dim j As Integer
         Dim strName As String
         Dim strCls As String
-        Dim strWK As String
 
         On Error Resume Next
 

@@ -5,7 +5,6 @@ Partial Module MainAndSub
 
     Public Sub SeparatePathAndFile(ByVal FullPath As String, Optional ByRef strGetPath As String = "", Optional ByRef strGetFile As String = "")
         'Purpose: フルパスからパス名とファイル名（もしくはフォルダー名）に分ける
-        Dim i As Integer
 
         '■ パス名とファイル名を分ける
         strGetPath = FullPath
@@ -310,7 +309,7 @@ Partial Module MainAndSub
             Next
         End If
 
-        Dim buffer, frm As Object
+        Dim frm As Object
         For Each frm In MainForm.Instance.MdiChildren
             If frm.Name = "frmClassS" Then
                 ' Open class windows are relabelled through the same table. This must happen
@@ -382,7 +381,7 @@ Partial Module MainAndSub
             Next
         End If
 
-        Dim buffer, frm As Object
+        Dim frm As Object
         For Each frm In MainForm.Instance.MdiChildren
             If frm.Name = "frmRoomS" Then
                 frm.lblRoom.Text = CStr(TranTBL(CInt(Val(frm.lblRoom.Text))))
@@ -433,7 +432,7 @@ Partial Module MainAndSub
             Next
         End If
 
-        Dim buffer, frm As Object
+        Dim frm As Object
         For Each frm In MainForm.Instance.MdiChildren
             If frm.Name = "frmTeachS" Then
                 frm.LblTeach.Text = CStr(TranTBL(CInt(Val(frm.LblTeach.Text))))

@@ -242,9 +242,7 @@ Inext4:
     Sub sJSoutAllZ()
         Dim index As Integer
         Dim index2 As Integer
-        Dim i As Integer
         Dim i2 As Integer
-        Dim i5 As Integer
         'エラーカウント
         errJUGYO = 0
         errSJUGYO = 0
@@ -253,7 +251,6 @@ Inext4:
         If gintJyugyo > 0 Then '授業があれば
             For index = 1 To gintJyugyo
                 If JUGYO(index).numMAX = 0 Then GoTo Inext1
-                i5 = 0
                 For index2 = 1 To JUGYO(index).numMAX
                     JUGYO(index).intDnum(index2) = 0
                     JUGYO(index).intHnum(index2) = 0
@@ -266,11 +263,9 @@ Inext1:
         End If
         If gintSJyugyo > 0 Then '選択合同授業があれば
             For i2 = 1 To gintSJyugyo
-                i = 0
                 ' Slots of a group with no CRLT rows are not cleared, but its numMAX is still set
                 ' to 0 below.
                 If Sentaku(i2).intCRLTMAX > 0 Then
-                    i5 = 0
                     For index = 1 To Sentaku(i2).numMAX
                         Sentaku(i2).intDnum(index) = 0
                         Sentaku(i2).intHnum(index) = 0

@@ -4,9 +4,9 @@ Partial Module MainAndSub
 
         Dim iCTN(20) As Integer
 
-        Dim i, k, P, F, CC, RR, LL, TT, JJ, SS As Integer
+        Dim i, k As Integer
         Dim Pr, Pr2 As Integer
-        Dim m, j As Integer
+        Dim j As Integer
 
         Dim UnDoFLGSAVE As Integer
 
@@ -186,9 +186,9 @@ Partial Module MainAndSub
 
         Dim iCTN(20) As Integer
 
-        Dim i, k, P, F, CC, RR, LL, TT, JJ, SS As Integer
+        Dim i, k As Integer
         Dim Pr, Pr2, JJH As Integer
-        Dim m, j As Integer
+        Dim j As Integer
 
         Dim UnDoFLGSAVE As Integer
 
@@ -449,7 +449,7 @@ Partial Module MainAndSub
     ''' </summary>
     Friend Function subiCTNSet(ByRef inTCR As tblINDH2020, ByVal vRoomNo(,) As Integer, ByRef iCRLTFlg As Integer, ByRef CC As Integer, ByRef RR As Integer, ByRef LL As Integer, ByRef TT As Integer, ByRef JJ As Integer, ByRef SS As Integer, Optional ByRef iCTN() As Integer = Nothing) As Integer
 
-        Dim i, k, m, Cr2, CrS, RS, JJK, i2 As Integer
+        Dim i, m, Cr2, RS As Integer
         Dim Pr2 As Integer
 
         RS = NO1

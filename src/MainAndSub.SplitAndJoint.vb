@@ -17,9 +17,7 @@ Partial Module MainAndSub
         ''  出力　：　０          - 正常終了
         ''            　　１      - パラメータエラー
         ''********************************************************************************
-        Dim result As Integer = 0
         Dim j As Integer
-        Dim ax As Integer
         Dim count As Integer
 
         '' （パラメータのチェック）
@@ -49,8 +47,7 @@ Partial Module MainAndSub
         '' （入れ直し）
         sItteJ(gintJyugyo)
         JUGYO(gintJyugyo).numMAX = 0
-        ax = JUGYO(JJ).numMAX
-        For j = 1 To ax
+        For j = 1 To JUGYO(JJ).numMAX
             ' Slot j of the new lesson is cleared before any write to it. Writes go to index
             ' numMAX, which is never above j, so copied periods are never overwritten.
             JUGYO(gintJyugyo).intDnum(j) = 0
@@ -94,7 +91,7 @@ Partial Module MainAndSub
         JJ = gintJyugyo
         Jn = 1
 
-        Return result
+        Return 0
     End Function
 
     ''' <summary>
@@ -110,13 +107,8 @@ Partial Module MainAndSub
         '**  出力　：　０          - 正常終了
         '**　　　　　　　１      - パラメータエラー
         '********************************************************************************
-        Dim result As Integer = 0
         Dim nn As Integer
         Dim i As Integer
-        Dim ax As Integer
-        Dim s As Integer
-        Dim xx As Integer
-        Dim bx As Integer
 
         ' （パラメータのチェック）
         nn = 0
@@ -139,8 +131,7 @@ Partial Module MainAndSub
         ' （入れ直し）
         sItteJ(gintJyugyo)
         JUGYO(gintJyugyo).numMAX = 0
-        ax = JUGYO(JJ).numMAX
-        For i = 1 To ax
+        For i = 1 To JUGYO(JJ).numMAX
             JUGYO(gintJyugyo).intDnum(i) = 0
             JUGYO(gintJyugyo).intHnum(i) = 0
             JUGYO(gintJyugyo).intNKJH(i).intJnum = 0
@@ -174,12 +165,9 @@ Partial Module MainAndSub
         JUGYO(JJ).numMAX = JUGYO(JJ).numMAX - nn
 
         ' （日限を修正）
-        s = 10
-        xx = 10
         ' Slot 0 seeds the count so that the first period gets group 1.
         JUGYO(JJ).intNKJH(0).intJnum = 0
-        bx = JUGYO(JJ).numMAX
-        For i = 1 To bx
+        For i = 1 To JUGYO(JJ).numMAX
             ' Each period opens a new group unless it directly follows the one before it. Example:
             ' Mon 2, Mon 3, Tue 1 gives 1, 1, 2.
             JUGYO(JJ).intNKJH(i).intJnum = JUGYO(JJ).intNKJH(i - 1).intJnum + 1
@@ -222,7 +210,7 @@ Partial Module MainAndSub
         JJ = gintJyugyo
         KN = 1
 
-        Return result
+        Return 0
     End Function
 
     ''' <summary>
