@@ -404,8 +404,6 @@ Partial Module MainAndSub
 
                 ReDim Preserve InClass2020(gintClass)
                 InClass2020(gintClass).Initialize()
-                ReDim Preserve InClass2020(gintClass)
-                InClass2020(gintClass).Initialize()
 
                 ReDim Preserve Class_Renamed(gintClass)
                 Class_Renamed(gintClass).Initialize()
@@ -437,8 +435,6 @@ Partial Module MainAndSub
                     gintRoom = gintRoom + 1
                     ReDim Preserve Room(gintRoom)
                     Room(gintRoom).Initialize()
-                    ReDim Preserve InRoom2020(gintRoom)
-                    InRoom2020(gintRoom).Initialize()
                     ReDim Preserve InRoom2020(gintRoom)
                     InRoom2020(gintRoom).Initialize()
 
@@ -489,8 +485,6 @@ Partial Module MainAndSub
 
                 ReDim Preserve InClass2020(gintClass)
                 InClass2020(gintClass).Initialize()
-                ReDim Preserve InClass2020(gintClass)
-                InClass2020(gintClass).Initialize()
 
                 ReDim Preserve Class_Renamed(gintClass)
                 Class_Renamed(gintClass).Initialize()
@@ -519,8 +513,6 @@ Partial Module MainAndSub
                     gintRoom = gintRoom + 1
                     ReDim Preserve Room(gintRoom)
                     Room(gintRoom).Initialize()
-                    ReDim Preserve InRoom2020(gintRoom)
-                    InRoom2020(gintRoom).Initialize()
                     ReDim Preserve InRoom2020(gintRoom)
                     InRoom2020(gintRoom).Initialize()
 

@@ -147,7 +147,6 @@ Partial Module MainAndSub
         MainForm.Instance.popCPASTE.Enabled = True
         popupDEF1.popClass = Class_Renamed(popupDEF1.popCINDEX).Clones
         popupDEF1.popInClass = InClass2020(popupDEF1.popCINDEX).Clones
-        popupDEF1.popInClass = InClass2020(popupDEF1.popCINDEX).Clones
 
         MainForm.Instance.popCCUT.Enabled = True
         MainForm.Instance.popCINS.Text = "挿入"
@@ -172,7 +171,6 @@ Partial Module MainAndSub
             For i = popupDEF1.popCINDEX + 1 To gintClass
                 ItteModosi.sItteC(i - 1)
                 Class_Renamed(i - 1) = Class_Renamed(i).Clones
-                InClass2020(i - 1) = InClass2020(i).Clones
                 InClass2020(i - 1) = InClass2020(i).Clones
             Next
             ' The last slot now holds a copy of the class before it. It is recorded for undo
@@ -320,9 +318,8 @@ Partial Module MainAndSub
         Next
         Erase TranTBL
         gintDAME = gintDAME_cp
-        ' forbidsetall skips the closing sJSSETALL calls.
+        ' forbidsetall skips the closing sJSSETALL call.
         If forbidsetall = False Then
-            sJSSETALL(True)
             sJSSETALL(True)
         End If
     End Sub 'ReNumClass
@@ -392,7 +389,6 @@ Partial Module MainAndSub
         gintDAME = gintDAME_cp
         If forbidsetall = False Then
             sJSSETALL(True)
-            sJSSETALL(True)
         End If
     End Sub 'ReNumRoom
     Public Sub ReNumTeach()
@@ -441,7 +437,6 @@ Partial Module MainAndSub
         Next
         Erase TranTBL
         gintDAME = gintDAME_cp
-        sJSSETALL(True)
         sJSSETALL(True)
     End Sub 'ReNumTeach
 

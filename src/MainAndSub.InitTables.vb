@@ -213,18 +213,9 @@ Partial Module MainAndSub
         ReDim InRoom2020(1)
         ReDim InLesson2020(1)
         ReDim InTeach2020(1)
-        ReDim InClass2020(1)
-        ReDim InRoom2020(1)
-        ReDim InLesson2020(1)
-        ReDim InTeach2020(1)
 
         ' The loop bound matches the ReDim bound of 1 above.
         For I = 0 To 1
-            InClass2020(I).Initialize()
-            InRoom2020(I).Initialize()
-            InLesson2020(I).Initialize()
-            InTeach2020(I).Initialize()
-
             InClass2020(I).Initialize()
             InRoom2020(I).Initialize()
             InLesson2020(I).Initialize()
@@ -234,18 +225,14 @@ Partial Module MainAndSub
         ReDim ItteO(10)
         ReDim ItteC(10)
         ReDim ItteC1(10)
-        ReDim ItteC1(10)
 
         ReDim ItteR(10)
-        ReDim ItteR1(10)
         ReDim ItteR1(10)
 
         ReDim ItteL(10)
         ReDim ItteL1(10)
-        ReDim ItteL1(10)
 
         ReDim ItteT(10)
-        ReDim ItteT1(10)
         ReDim ItteT1(10)
 
         ReDim ItteJ(10)
@@ -265,7 +252,6 @@ Partial Module MainAndSub
             ItteL(I).Initialize()
             ItteL1(I).Initialize()
             ItteT(I).Initialize()
-            ItteT1(I).Initialize()
             ItteT1(I).Initialize()
 
 

@@ -179,7 +179,6 @@ Partial Module MainAndSub
         TranTBL = Nothing
         gintDAME = UnDoFLGSAVE
         sJSSETALL(True)
-        sJSSETALL(True)
     End Sub
 
     Public Sub ReNumSJyugyo(ByRef BintSjyugyo As Integer)
@@ -333,7 +332,6 @@ Partial Module MainAndSub
         TranTBL = Nothing
         gintDAME = UnDoFLGSAVE
         sJSSETALL(True)
-        sJSSETALL(True)
 
     End Sub
 
@@ -414,7 +412,6 @@ Partial Module MainAndSub
 
         gintDAME = UnDoFLGSAVE
 
-        sJSSETALL(True)
         sJSSETALL(True)
 
 
