@@ -301,7 +301,7 @@ Partial Module MainAndSub
                 If i <= GintNEN_MAX Then
                     Class_Renamed(gintClass).strZoku1 = gstrNEN(i)
                 Else
-                    Class_Renamed(gintClass).strZoku1 = gstrNEN(17 - 1)
+                    Class_Renamed(gintClass).strZoku1 = gstrNEN(16)
                 End If
                 Class_Renamed(gintClass).strZoku2 = ""
                 Class_Renamed(gintClass).strZoku3 = ""
@@ -334,7 +334,7 @@ Partial Module MainAndSub
                     If i <= GintNEN_MAX Then
                         Room(gintRoom).strZoku1 = gstrNEN(i)
                     Else
-                        Room(gintRoom).strZoku1 = gstrNEN(17 - 1)
+                        Room(gintRoom).strZoku1 = gstrNEN(16)
                     End If
                     Room(gintRoom).strZoku2 = ""
                     Room(gintRoom).strZoku3 = ""
@@ -374,7 +374,7 @@ Partial Module MainAndSub
 
         ' The middle school part always makes 3 grades of iCls classes each, and the high school
         ' loop below makes 3 more, so 6 × iCls classes are added in all.
-        For i = 1 To 4 - 1 ' 3
+        For i = 1 To 3
             strName = ""
             ' Middle school grade names get an "M" prefix for istrN 1 and 2. For istrN 3 the plain
             ' numeral is used, so those names look like high school grade names except for the
@@ -460,7 +460,7 @@ Partial Module MainAndSub
             Next j
         Next i
 
-        For i = 1 To 4 - 1 '高１～3 
+        For i = 1 To 3 '高１～3
             strName = ""
             If istrN = 1 Then '年
                 strName = gstrNumNM(i)

@@ -288,16 +288,16 @@ Inext1:
                 ' The array is resized to NOKORI(0).intNum + 1 elements before sorting, so only
                 ' indices 0 to intNum take part.
                 Array.Resize(NOKORI, NOKORI(0).intNum + 1)
-                Array.Sort(NOKORI, Function(left As tblNOKORI, right As tblNOKORI) If(left.intC = right.intC, left.intL - right.intL, CShort(left.intC - right.intC)))
+                Array.Sort(NOKORI, Function(left As tblNOKORI, right As tblNOKORI) If(left.intC = right.intC, left.intL - right.intL, left.intC - right.intC))
             Case 2
                 Array.Resize(NOKORI, NOKORI(0).intNum + 1)
-                Array.Sort(NOKORI, Function(left As tblNOKORI, right As tblNOKORI) If(left.intR = right.intR, left.intT - right.intT, CShort(left.intR - right.intR)))
+                Array.Sort(NOKORI, Function(left As tblNOKORI, right As tblNOKORI) If(left.intR = right.intR, left.intT - right.intT, left.intR - right.intR))
             Case 3
                 Array.Resize(NOKORI, NOKORI(0).intNum + 1)
-                Array.Sort(NOKORI, Function(left As tblNOKORI, right As tblNOKORI) If(left.intL = right.intL, left.intC - right.intC, CShort(left.intL - right.intL)))
+                Array.Sort(NOKORI, Function(left As tblNOKORI, right As tblNOKORI) If(left.intL = right.intL, left.intC - right.intC, left.intL - right.intL))
             Case 4
                 Array.Resize(NOKORI, NOKORI(0).intNum + 1)
-                Array.Sort(NOKORI, Function(left As tblNOKORI, right As tblNOKORI) If(left.intT = right.intT, left.intC - right.intC, CShort(left.intT - right.intT)))
+                Array.Sort(NOKORI, Function(left As tblNOKORI, right As tblNOKORI) If(left.intT = right.intT, left.intC - right.intC, left.intT - right.intT))
         End Select
     End Sub
     ''' <summary>

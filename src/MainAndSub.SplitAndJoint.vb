@@ -119,7 +119,7 @@ Partial Module MainAndSub
         Next i
         If (nn = JUGYO(JJ).numMAX) Then
             '//パラメータエラー
-            Return (1)
+            Return 1
         End If
 
         '' （空授業の作成）
