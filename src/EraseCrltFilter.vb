@@ -40,14 +40,14 @@ Friend Class EraseCrltFilter
     End Function
 
     ''' <summary>Scales the row CRLT(0) of a lesson.</summary>
-    Public Function ScaleLessonCounts(ByVal j As TblAllJYUGYO) As TblAllJYUGYO
+    Public Function ScaleLessonRow(ByVal j As TblAllJYUGYO) As TblAllJYUGYO
         Dim c As TblAllJYUGYO = tJYUGYOClones(j)
         If c.CRLT IsNot Nothing Then c.CRLT(0) = Scale(c.CRLT(0))
         Return c
     End Function
 
     ''' <summary>Scales an entry of the remaining-periods list; its count intNum stays.</summary>
-    Public Function ScaleKoriCounts(ByVal k As AIgogo.tblNOKORI) As AIgogo.tblNOKORI
+    Public Function ScaleNokoriLine(ByVal k As AIgogo.tblNOKORI) As AIgogo.tblNOKORI
         k.intC *= ScaleFactors.intC
         k.intR *= ScaleFactors.intR
         k.intL *= ScaleFactors.intL

@@ -201,55 +201,55 @@ Partial Module MainAndSub
 
     Public Sub SentakuEditAt(ByVal CRLT As tblCRLT)
         Dim counter As Integer
-        Dim rgnswt As SByte
-        Dim tas As New List(Of TblAllJYUGYO)(Sentaku)
+        Dim removeResult As SByte
+        Dim entries As New List(Of TblAllJYUGYO)(Sentaku)
         Dim index As Integer
 
         For counter = 1 To gintSJyugyo
-            index = tas.IndexOf(Sentaku(counter))
+            index = entries.IndexOf(Sentaku(counter))
             ' The RemoveCRLT result selects the action. -2 skips the entry, -1 reinitialises it, 0
             ' removes it, and any value above 0 only records it for undo.
-            rgnswt = Sentaku(counter).RemoveCRLT(CRLT)
+            removeResult = Sentaku(counter).RemoveCRLT(CRLT)
 
-            If rgnswt = -2 Then Continue For
-            If rgnswt = -1 Then
+            If removeResult = -2 Then Continue For
+            If removeResult = -1 Then
                 Sentaku(counter).Initialize()
-            ElseIf rgnswt = 0 Then
+            ElseIf removeResult = 0 Then
                 ItteModosi.sItteS(counter)
-                tas.RemoveAt(index)
+                entries.RemoveAt(index)
                 gintSJyugyo -= 1
-            ElseIf rgnswt > 0 Then
+            ElseIf removeResult > 0 Then
                 ItteModosi.sItteS(counter)
             End If
-            If rgnswt <> 0 Then tas(index) = Sentaku(counter)
+            If removeResult <> 0 Then entries(index) = Sentaku(counter)
         Next
         ' The array is rebuilt only after the loop, so Sentaku indexes do not shift while it runs.
-        Sentaku = tas.ToArray
+        Sentaku = entries.ToArray
         AI2020.AllSJ_PrepareAI()
     End Sub
 
     Public Sub JyugyoEditAt(ByVal CRLT As tblCRLT)
         Dim counter As Integer
-        Dim tas As New ArrayList(JUGYO)
-        Dim uyy As Boolean
+        Dim entries As New ArrayList(JUGYO)
+        Dim matched As Boolean
         Dim index As Integer
         If gintJyugyo > 0 Then ItteModosi.sItteJ(0)
 
         For counter = 1 To gintJyugyo
-            index = tas.IndexOf(JUGYO(counter))
+            index = entries.IndexOf(JUGYO(counter))
             ' A lesson matches when any nonzero field of its first CRLT entry equals the same
             ' field of CRLT. Zero fields never match.
             If (JUGYO(counter).CRLT(0).intC <> 0 AndAlso JUGYO(counter).CRLT(0).intC = CRLT.intC) _
                 OrElse (JUGYO(counter).CRLT(0).intL <> 0 AndAlso JUGYO(counter).CRLT(0).intL = CRLT.intL) _
                 OrElse (JUGYO(counter).CRLT(0).intR <> 0 AndAlso JUGYO(counter).CRLT(0).intR = CRLT.intR) _
-                OrElse (JUGYO(counter).CRLT(0).intT <> 0 AndAlso JUGYO(counter).CRLT(0).intT = CRLT.intT) Then uyy = True Else uyy = False
+                OrElse (JUGYO(counter).CRLT(0).intT <> 0 AndAlso JUGYO(counter).CRLT(0).intT = CRLT.intT) Then matched = True Else matched = False
 
-            If uyy Then
-                tas.RemoveAt(index)
+            If matched Then
+                entries.RemoveAt(index)
                 gintJyugyo -= 1
             End If
         Next
-        JUGYO = tas.ToArray(GetType(TblAllJYUGYO))
+        JUGYO = entries.ToArray(GetType(TblAllJYUGYO))
     End Sub
     Public Sub ReNumClass(Optional ByVal forbidsetall As Boolean = False)
         'Purpose: 学級番号付け替え
@@ -454,8 +454,8 @@ Partial Module MainAndSub
         filter.ScaleFactors.intT = Math.Abs(CInt(Not TReplace))
 
         Sentaku = Array.ConvertAll(Of TblAllJYUGYO, TblAllJYUGYO)(Sentaku, AddressOf filter.ApplyDeadOrAliveFilter)
-        JUGYO = Array.ConvertAll(Of TblAllJYUGYO, TblAllJYUGYO)(JUGYO, AddressOf filter.ScaleLessonCounts)
-        AIgogo.NOKORI = Array.ConvertAll(Of AIgogo.tblNOKORI, AIgogo.tblNOKORI)(AIgogo.NOKORI, AddressOf filter.ScaleKoriCounts)
+        JUGYO = Array.ConvertAll(Of TblAllJYUGYO, TblAllJYUGYO)(JUGYO, AddressOf filter.ScaleLessonRow)
+        AIgogo.NOKORI = Array.ConvertAll(Of AIgogo.tblNOKORI, AIgogo.tblNOKORI)(AIgogo.NOKORI, AddressOf filter.ScaleNokoriLine)
 
         ' Every placement of every lesson is cleared, whatever the filter selected.
         If gintJyugyo > 0 Then

@@ -9,9 +9,9 @@ Partial Module MainAndSub
             Exit Function
         End If
         Dim i, L As Integer
-        Dim val, zz As String
+        Dim names, lessonName As String
 
-        val = ""
+        names = ""
         For i = 1 To Sentaku(SS).intCRLTMAX
             ' An entry counts only when character Jnum of jFlg is "○". If Jnum is past the end of
             ' jFlg, Mid returns "" and the entry is skipped.
@@ -24,21 +24,21 @@ Partial Module MainAndSub
                         L = Sentaku(SS).CRLT(i).intL
                         Select Case gintSSName
                             Case 1
-                                zz = Trim$(Lesson(L).strName)
+                                lessonName = Trim$(Lesson(L).strName)
                             Case 2
-                                zz = Trim$(Lesson(L).strName1)
+                                lessonName = Trim$(Lesson(L).strName1)
                             Case 3
-                                zz = Trim$(Lesson(L).strName2)
+                                lessonName = Trim$(Lesson(L).strName2)
                         End Select
-                        If val = "" Then
-                            val = zz
+                        If names = "" Then
+                            names = lessonName
                         Else
                             ' InStr tests for a substring, so a name already present anywhere in
-                            ' val is not appended, even inside a longer name. For example, with
-                            ' val "英語A", a zz of "英語" is skipped. An empty zz is never appended,
-                            ' because InStr finds an empty string at position 1.
-                            If InStr(1, val, Trim$(zz)) <= 0 Then
-                                val = val + "、" + zz
+                            ' names is not appended, even inside a longer name. For example, with
+                            ' names "英語A", a lessonName of "英語" is skipped. An empty lessonName is
+                            ' never appended, because InStr finds an empty string at position 1.
+                            If InStr(1, names, Trim$(lessonName)) <= 0 Then
+                                names = names + "、" + lessonName
                             End If
                         End If
                     End If
@@ -47,17 +47,17 @@ Partial Module MainAndSub
                         L = Sentaku(SS).CRLT(i).intL
                         Select Case gintSSName
                             Case 1
-                                zz = Trim$(Lesson(L).strName)
+                                lessonName = Trim$(Lesson(L).strName)
                             Case 2
-                                zz = Trim$(Lesson(L).strName1)
+                                lessonName = Trim$(Lesson(L).strName1)
                             Case 3
-                                zz = Trim$(Lesson(L).strName2)
+                                lessonName = Trim$(Lesson(L).strName2)
                         End Select
-                        If val = "" Then
-                            val = zz
+                        If names = "" Then
+                            names = lessonName
                         Else
-                            If InStr(1, val, Trim$(zz)) <= 0 Then
-                                val = val + "、" + zz
+                            If InStr(1, names, Trim$(lessonName)) <= 0 Then
+                                names = names + "、" + lessonName
                             End If
                         End If
                     End If
@@ -66,17 +66,17 @@ Partial Module MainAndSub
                         L = Sentaku(SS).CRLT(i).intL
                         Select Case gintSSName
                             Case 1
-                                zz = Trim$(Lesson(L).strName)
+                                lessonName = Trim$(Lesson(L).strName)
                             Case 2
-                                zz = Trim$(Lesson(L).strName1)
+                                lessonName = Trim$(Lesson(L).strName1)
                             Case 3
-                                zz = Trim$(Lesson(L).strName2)
+                                lessonName = Trim$(Lesson(L).strName2)
                         End Select
-                        If val = "" Then
-                            val = zz
+                        If names = "" Then
+                            names = lessonName
                         Else
-                            If InStr(1, val, Trim$(zz)) <= 0 Then
-                                val = val + "、" + zz
+                            If InStr(1, names, Trim$(lessonName)) <= 0 Then
+                                names = names + "、" + lessonName
                             End If
                         End If
                     End If
@@ -84,8 +84,8 @@ Partial Module MainAndSub
             End If
         Next
         ' When no entry matched, the set name assigned at the top is kept.
-        If val <> "" Then
-            fstrSSName = val
+        If names <> "" Then
+            fstrSSName = names
         End If
     End Function
 

@@ -24,14 +24,14 @@ Partial Module MainAndSub
         Meform.BringToFront()
 
     End Sub
-    Public Sub sfrmEnableALLnMe(ByRef Meform As Form, ByRef BTorF As Boolean)
+    Public Sub sfrmEnableALLnMe(ByRef Meform As Form, ByRef enable As Boolean)
         Static _isEnabling As Boolean
         Dim frmwork As Object
         If _isEnabling = True Then Exit Sub
         _isEnabling = True
         For Each frmwork In MainForm.Instance.MdiChildren
             ' Unlike the paint routine, this does not check IsDisposed before setting Enabled.
-            If frmwork.Name <> Meform.Name Then frmwork.Enabled = BTorF
+            If frmwork.Name <> Meform.Name Then frmwork.Enabled = enable
         Next frmwork
         Meform.BringToFront()
         _isEnabling = False
@@ -40,17 +40,17 @@ Partial Module MainAndSub
         Dim frmwork As Object
         If jyuCRLT.numMAX > 0 Then
             Dim i As Integer
-            Dim iffe As Integer
-            iffe = 0
+            Dim placed As Integer
+            placed = 0
             For i = 1 To jyuCRLT.numMAX
                 ' Windows are repainted only if at least one entry from 1 to numMAX has both
                 ' intDnum and intHnum above zero. If numMAX is zero, nothing is repainted.
                 If jyuCRLT.intDnum(i) > 0 And jyuCRLT.intHnum(i) > 0 Then
-                    iffe = 1
+                    placed = 1
                     Exit For
                 End If
             Next i
-            If iffe = 1 Then
+            If placed = 1 Then
                 For Each frmwork In MainForm.Instance.MdiChildren
                     If frmwork.Name = "frmClassS" Then
                         ' Members are resolved late under Option Strict Off, so each form with
@@ -463,11 +463,11 @@ Partial Module MainAndSub
         End If
         If wEnabled = True Then comb3.Enabled = wEnabled
     End Sub
-    Public Function PadAndWidenText(ByVal strAA As String, ByVal iNN As Integer) As String
-        Dim strBB As String
-        strBB = strAA + "　　　　　　　　　　　　　　　　　　　　　"
-        strBB = Left(strBB, iNN)
-        PadAndWidenText = StrConv(strBB, VbStrConv.Wide)
+    Public Function PadAndWidenText(ByVal text As String, ByVal width As Integer) As String
+        Dim padded As String
+        padded = text + "　　　　　　　　　　　　　　　　　　　　　"
+        padded = Left(padded, width)
+        PadAndWidenText = StrConv(padded, VbStrConv.Wide)
     End Function
     Public Sub sTanninSet(ByRef CC As Integer)
         Dim j As Integer

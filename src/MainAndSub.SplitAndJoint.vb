@@ -251,7 +251,7 @@ Partial Module MainAndSub
         Dim kk As Short
         Dim ss As Short
         Dim jj As Short
-        Dim ftn As String
+        Dim subjectName As String
 
         sItteJ(0)
         sItteS(0)
@@ -261,25 +261,25 @@ Partial Module MainAndSub
         For jj = 1 To gintJyugyo
             If (JUGYO(jj).CRLT(0).intC = CC) And _
               (JUGYO(jj).CRLT(0).intT = TT) Then
-                ftn = Trim(Lesson(JUGYO(jj).CRLT(0).intL).strName)
+                subjectName = Trim(Lesson(JUGYO(jj).CRLT(0).intL).strName)
 
                 ' True when the trimmed subject name is one of the listed homeroom names (LHR in
                 ' full and half width) or equals GSTRLHRname.
-                If Not ((ftn <> "ＬＨＲ") AndAlso (ftn <> "LHR") AndAlso (ftn <> "学活") AndAlso (ftn <> "学級活動") AndAlso (ftn <> "がっかつ") _
-                  AndAlso (ftn <> "どうとく") AndAlso (ftn <> "道徳") _
-                  AndAlso (ftn <> "総合") AndAlso (ftn <> "総合的学習") AndAlso (ftn <> "課題研究")) _
-                  OrElse (ftn = GSTRLHRname) Then
+                If Not ((subjectName <> "ＬＨＲ") AndAlso (subjectName <> "LHR") AndAlso (subjectName <> "学活") AndAlso (subjectName <> "学級活動") AndAlso (subjectName <> "がっかつ") _
+                  AndAlso (subjectName <> "どうとく") AndAlso (subjectName <> "道徳") _
+                  AndAlso (subjectName <> "総合") AndAlso (subjectName <> "総合的学習") AndAlso (subjectName <> "課題研究")) _
+                  OrElse (subjectName = GSTRLHRname) Then
                     JUGYO(jj).CRLT(0).intT = 0
                 End If
             End If
             ' This runs after the CC step on the same lesson. When CC equals NewCC, a teacher just
             ' set to 0 is then changed from 0 to TT.
             If (JUGYO(jj).CRLT(0).intC = NewCC) And (JUGYO(jj).CRLT(0).intT <> TT) Then
-                ftn = Trim(Lesson(JUGYO(jj).CRLT(0).intL).strName)
-                If Not ((ftn <> "ＬＨＲ") AndAlso (ftn <> "LHR") AndAlso (ftn <> "学活") AndAlso (ftn <> "学級活動") AndAlso (ftn <> "がっかつ") _
-                  AndAlso (ftn <> "どうとく") AndAlso (ftn <> "道徳") _
-                  AndAlso (ftn <> "総合") AndAlso (ftn <> "総合的学習") AndAlso (ftn <> "課題研究")) _
-                  OrElse (ftn = GSTRLHRname) Then
+                subjectName = Trim(Lesson(JUGYO(jj).CRLT(0).intL).strName)
+                If Not ((subjectName <> "ＬＨＲ") AndAlso (subjectName <> "LHR") AndAlso (subjectName <> "学活") AndAlso (subjectName <> "学級活動") AndAlso (subjectName <> "がっかつ") _
+                  AndAlso (subjectName <> "どうとく") AndAlso (subjectName <> "道徳") _
+                  AndAlso (subjectName <> "総合") AndAlso (subjectName <> "総合的学習") AndAlso (subjectName <> "課題研究")) _
+                  OrElse (subjectName = GSTRLHRname) Then
                     Call sJchange(jj, 4, JUGYO(jj).CRLT(0).intT, TT)
                 End If
             End If
@@ -291,21 +291,21 @@ Partial Module MainAndSub
             For kk = 1 To Sentaku(ss).intCRLTMAX
                 If (Sentaku(ss).CRLT(kk).intC = CC) And _
                   (Sentaku(ss).CRLT(kk).intT = TT) Then
-                    ftn = Trim(Lesson(Sentaku(ss).CRLT(kk).intL).strName)
-                    If Not ((ftn <> "ＬＨＲ") AndAlso (ftn <> "LHR") AndAlso (ftn <> "学活") AndAlso (ftn <> "学級活動") AndAlso (ftn <> "がっかつ") _
-                      AndAlso (ftn <> "どうとく") AndAlso (ftn <> "道徳") _
-                      AndAlso (ftn <> "総合") AndAlso (ftn <> "総合的学習") AndAlso (ftn <> "課題研究")) _
-                      OrElse (ftn = GSTRLHRname) Then
+                    subjectName = Trim(Lesson(Sentaku(ss).CRLT(kk).intL).strName)
+                    If Not ((subjectName <> "ＬＨＲ") AndAlso (subjectName <> "LHR") AndAlso (subjectName <> "学活") AndAlso (subjectName <> "学級活動") AndAlso (subjectName <> "がっかつ") _
+                      AndAlso (subjectName <> "どうとく") AndAlso (subjectName <> "道徳") _
+                      AndAlso (subjectName <> "総合") AndAlso (subjectName <> "総合的学習") AndAlso (subjectName <> "課題研究")) _
+                      OrElse (subjectName = GSTRLHRname) Then
                         Sentaku(ss).CRLT(kk).intT = 0
                     End If
                 End If
                 If (Sentaku(ss).CRLT(kk).intC = NewCC) And _
                   (Sentaku(ss).CRLT(kk).intT <> TT) Then
-                    ftn = Trim(Lesson(Sentaku(ss).CRLT(kk).intL).strName)
-                    If Not ((ftn <> "ＬＨＲ") AndAlso (ftn <> "LHR") AndAlso (ftn <> "学活") AndAlso (ftn <> "学級活動") AndAlso (ftn <> "がっかつ") _
-                      AndAlso (ftn <> "どうとく") AndAlso (ftn <> "道徳") _
-                      AndAlso (ftn <> "総合") AndAlso (ftn <> "総合的学習") AndAlso (ftn <> "課題研究")) _
-                      OrElse (ftn = GSTRLHRname) Then
+                    subjectName = Trim(Lesson(Sentaku(ss).CRLT(kk).intL).strName)
+                    If Not ((subjectName <> "ＬＨＲ") AndAlso (subjectName <> "LHR") AndAlso (subjectName <> "学活") AndAlso (subjectName <> "学級活動") AndAlso (subjectName <> "がっかつ") _
+                      AndAlso (subjectName <> "どうとく") AndAlso (subjectName <> "道徳") _
+                      AndAlso (subjectName <> "総合") AndAlso (subjectName <> "総合的学習") AndAlso (subjectName <> "課題研究")) _
+                      OrElse (subjectName = GSTRLHRname) Then
                         Call sSchange(ss, 4, Sentaku(ss).CRLT(kk).intT, TT, kk)
                     End If
                 End If
@@ -324,56 +324,56 @@ Partial Module MainAndSub
     Public Function funSComp(ByRef s1 As TblAllJYUGYO, ByRef s2 As TblAllJYUGYO, ByRef SFlg As Integer) As Integer
         ' Indexes 1 to 40 hold the sorted keys. Index 0 holds intCRLTMAX, which counts duplicates
         ' too.
-        Dim Wtap(40) As Integer
-        Dim Wtbp(40) As Integer
+        Dim keys1(40) As Integer
+        Dim keys2(40) As Integer
 
         Dim result As Integer = 0
         Dim k As Integer = 1
         Dim n As Integer
         Dim j As Integer
         Dim i As Integer
-        Dim Wd As Integer
+        Dim key As Integer
         Dim wcnt As Integer
 
         '//
         '//   uJyugyo内のコマ（科目）を配列にセットする処理
         '//
-        Wtap(0) = s1.intCRLTMAX
+        keys1(0) = s1.intCRLTMAX
         ' SFlg picks the key: 1 teacher, 2 subject, 3 class, 4 room. Each lesson's keys are
         ' insertion-sorted ascending with duplicates dropped. Example: teachers 5, 2, 5 give 2, 5.
         For i = 1 To s1.intCRLTMAX
             Select Case SFlg
                 Case 1
-                    Wd = s1.CRLT(i).intT
+                    key = s1.CRLT(i).intT
                 Case 2
-                    Wd = s1.CRLT(i).intL
+                    key = s1.CRLT(i).intL
                 Case 3
-                    Wd = s1.CRLT(i).intC
+                    key = s1.CRLT(i).intC
                 Case 4
-                    Wd = s1.CRLT(i).intR
+                    key = s1.CRLT(i).intR
             End Select
             If (k > 1) Then
                 For n = 1 To k - 1
-                    If (Wtap(n) = Wd) Then
-                        Wd = 0
+                    If (keys1(n) = key) Then
+                        key = 0
                         Exit For
                     End If
-                    If (Wtap(n) > Wd) Then
+                    If (keys1(n) > key) Then
                         For j = k - 1 To n Step -1
-                            Wtap(j + 1) = Wtap(j)
+                            keys1(j + 1) = keys1(j)
                         Next j
-                        Wtap(n) = Wd
+                        keys1(n) = key
                         Exit For
                     End If
-                    If (n = k - 1) And (Wd > Wtap(n)) Then
-                        Wtap(n + 1) = Wd
+                    If (n = k - 1) And (key > keys1(n)) Then
+                        keys1(n + 1) = key
                     End If
                 Next n
-                If (Wd <> 0) Then
+                If (key <> 0) Then
                     k = k + 1
                 End If
             Else
-                Wtap(1) = Wd
+                keys1(1) = key
                 k = k + 1
             End If
         Next i
@@ -381,40 +381,40 @@ Partial Module MainAndSub
         '//   uJyugyo内のコマ（科目）を配列にセットする処理
         '//
         k = 1
-        Wtbp(0) = s2.intCRLTMAX
+        keys2(0) = s2.intCRLTMAX
         For i = 1 To s2.intCRLTMAX
             Select Case SFlg
                 Case 1
-                    Wd = s2.CRLT(i).intT
+                    key = s2.CRLT(i).intT
                 Case 2
-                    Wd = s2.CRLT(i).intL
+                    key = s2.CRLT(i).intL
                 Case 3
-                    Wd = s2.CRLT(i).intC
+                    key = s2.CRLT(i).intC
                 Case 4
-                    Wd = s2.CRLT(i).intR
+                    key = s2.CRLT(i).intR
             End Select
             If (k > 1) Then
                 For n = 1 To k - 1
-                    If (Wtbp(n) = Wd) Then
-                        Wd = 0
+                    If (keys2(n) = key) Then
+                        key = 0
                         Exit For
                     End If
-                    If (Wtbp(n) > Wd) Then
+                    If (keys2(n) > key) Then
                         For j = k - 1 To n Step -1
-                            Wtbp(j + 1) = Wtbp(j)
+                            keys2(j + 1) = keys2(j)
                         Next j
-                        Wtbp(n) = Wd
+                        keys2(n) = key
                         Exit For
                     End If
-                    If (n = k - 1) And (Wd > Wtbp(n)) Then
-                        Wtbp(n + 1) = Wd
+                    If (n = k - 1) And (key > keys2(n)) Then
+                        keys2(n + 1) = key
                     End If
                 Next n
-                If (Wd <> 0) Then
+                If (key <> 0) Then
                     k = k + 1
                 End If
             Else
-                Wtbp(1) = Wd
+                keys2(1) = key
                 k = k + 1
             End If
         Next i
@@ -424,32 +424,32 @@ Partial Module MainAndSub
 
         ' The compare runs to one past the shorter count. The distinct list is never longer than
         ' its count, so that slot is zero unless all 40 are used.
-        If Wtap(0) > Wtbp(0) Then
-            wcnt = Wtbp(0) + 1
+        If keys1(0) > keys2(0) Then
+            wcnt = keys2(0) + 1
         Else
-            wcnt = Wtap(0) + 1
+            wcnt = keys1(0) + 1
         End If
         For i = 1 To wcnt
-            If (Wtap(i) > 0) Then
-                If (Wtbp(i) > 0) Then
+            If (keys1(i) > 0) Then
+                If (keys2(i) > 0) Then
                     ' Lists are compared element by element. A list that matches to its end sorts
                     ' before a longer one, so 2 goes before 2, 5.
-                    If (Wtap(i) > Wtbp(i)) Then
+                    If (keys1(i) > keys2(i)) Then
                         result = 1
                         Exit For
                     End If
-                    If (Wtap(i) < Wtbp(i)) Then
+                    If (keys1(i) < keys2(i)) Then
                         Exit For
                     End If
                 Else
-                    If (Wtap(i) <> 0) Then
+                    If (keys1(i) <> 0) Then
                         result = 1
                         Exit For
                     End If
                     Exit For
                 End If
             Else
-                If (Wtbp(i) <> 0) Then
+                If (keys2(i) <> 0) Then
                     Exit For
                 Else
                     ' With equal key lists, the lesson with the larger intNum sorts after the

@@ -47,9 +47,6 @@ Partial Module MainAndSub
 
     Public gintDisp2 As Integer
 
-    Private _isPainting As Boolean
-    Private _isEnabling As Boolean
-
     Public Sub subGuideMES()
 
         Dim wstrGuide As String
