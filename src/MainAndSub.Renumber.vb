@@ -8,10 +8,10 @@ Partial Module MainAndSub
         Dim Pr, Pr2 As Integer
         Dim j As Integer
 
-        Dim UnDoFLGSAVE As Integer
+        Dim gintDAME_cp As Integer
 
         ' gintDAME is held at NO1 while renumbering and gets its previous value back at the end.
-        UnDoFLGSAVE = gintDAME
+        gintDAME_cp = gintDAME
         gintDAME = NO1
         ' Runs only when BackFLG is 0, before any number is changed.
         If BackFLG = 0 Then
@@ -177,7 +177,7 @@ Partial Module MainAndSub
         Next
         ' Released only after every schedule has been rewritten, since each loop reads the table.
         TranTBL = Nothing
-        gintDAME = UnDoFLGSAVE
+        gintDAME = gintDAME_cp
         sJSSETALL(True)
     End Sub
 
@@ -189,9 +189,9 @@ Partial Module MainAndSub
         Dim Pr, Pr2, JJH As Integer
         Dim j As Integer
 
-        Dim UnDoFLGSAVE As Integer
+        Dim gintDAME_cp As Integer
 
-        UnDoFLGSAVE = gintDAME
+        gintDAME_cp = gintDAME
         gintDAME = NO1
         If BackFLG = 0 Then
             sItteS(0)
@@ -330,7 +330,7 @@ Partial Module MainAndSub
             Next
         Next
         TranTBL = Nothing
-        gintDAME = UnDoFLGSAVE
+        gintDAME = gintDAME_cp
         sJSSETALL(True)
 
     End Sub
@@ -338,8 +338,8 @@ Partial Module MainAndSub
     Public Sub ReNumLesson()
 
         Dim j, m As Integer
-        Dim UnDoFLGSAVE As Integer
-        UnDoFLGSAVE = gintDAME
+        Dim gintDAME_cp As Integer
+        gintDAME_cp = gintDAME
         gintDAME = NO1
         ' These are called before any number changes. sItteJ and sItteS are skipped when their
         ' counts are zero.
@@ -410,7 +410,7 @@ Partial Module MainAndSub
         Next
         TranTBL = Nothing
 
-        gintDAME = UnDoFLGSAVE
+        gintDAME = gintDAME_cp
 
         sJSSETALL(True)
 
