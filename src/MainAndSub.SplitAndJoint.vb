@@ -221,10 +221,10 @@ Partial Module MainAndSub
 
         Dim Index As Integer = popIndexj
 
-        Dim nCount = Index + (pJyugyo.Length)
+        Dim nCount = Index + pJyugyo.Length
         If nCount > JUGYO.Length Then
             ' The size leaves one spare slot past the copied range.
-            Array.Resize(JUGYO, Index + (pJyugyo.Length) + 1)
+            Array.Resize(JUGYO, nCount + 1)
             ' Slots added by Resize have iOPT = Nothing and need Initialize. Slots that already
             ' existed are skipped.
             For i As Integer = 0 To JUGYO.Length - 1
